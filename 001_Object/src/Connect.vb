@@ -20,7 +20,7 @@ Public Class Connect
     Public ServerName As String = "."
     Public Shared ReadOnly Property ConnectionStrings() As String
         Get
-            Return "Data Source=.;Initial Catalog=EACS_63;user=sa;Password=YOUR_PASSWORD;connection timeout=30;Asynchronous Processing=True"
+            Return "Data Source=.;Initial Catalog=EACS_63;user=sa;Password=YOUR_PASSWORD;connection timeout=30"
         End Get
     End Property
 End Class
