@@ -156,6 +156,8 @@ Public Class Form1
                     i = stream.Read(bytes, 0, bytes.Length)
 
                 End While
+                AtragMessageGeldi = True
+                AtragMESSAGE = "AtragKesildi"
             Catch ex As Exception
                 AtragMessageGeldi = True
                 AtragMESSAGE = "AtragKesildi"
