@@ -66,11 +66,11 @@ Public Class USERS
         GC.SuppressFinalize(Me)
     End Sub
     Public Overrides Function ToString() As String
-        Return _password
+        Return _user
     End Function
     Public Function DoInsert() As Boolean
         Dim Cnn As New SqlConnection(Connect.ConnectionStrings)
-        Dim cmd As New SqlCommand("Insert Into Users (user,password,authority) values (@user,@password,@authority)", Cnn)
+        Dim cmd As New SqlCommand("Insert Into Users ([user],password,authority) values (@user,@password,@authority)", Cnn)
         cmd.Parameters.Add("@user", SqlDbType.VarChar, 100).Value = _user
         cmd.Parameters.Add("@password", SqlDbType.VarChar, 100).Value = _password
         cmd.Parameters.Add("@authority", SqlDbType.Int).Value = _authority
@@ -88,7 +88,7 @@ Public Class USERS
     End Function
     Public Function DoUpdate() As Boolean
         Dim Cnn As New SqlConnection(Connect.ConnectionStrings)
-        Dim cmd As New SqlCommand("Update Users Set password=@password,authority=@authority where user=@user", Cnn)
+        Dim cmd As New SqlCommand("Update Users Set password=@password,authority=@authority where [user]=@user", Cnn)
         cmd.Parameters.Add("@user", SqlDbType.VarChar, 100).Value = _user
         cmd.Parameters.Add("@password", SqlDbType.VarChar, 100).Value = _password
         cmd.Parameters.Add("@authority", SqlDbType.Int).Value = _authority
@@ -106,7 +106,7 @@ Public Class USERS
     End Function
     Public Function DoDelete() As Boolean
         Dim Cnn As New SqlConnection(Connect.ConnectionStrings)
-        Dim cmd As New SqlCommand("Delete From Users where user=@user", Cnn)
+        Dim cmd As New SqlCommand("Delete From Users where [user]=@user", Cnn)
         cmd.Parameters.Add("@user", SqlDbType.VarChar, 100).Value = _user
         Try
             If Cnn.State = ConnectionState.Open Then Cnn.Close()
@@ -123,7 +123,7 @@ Public Class USERS
 
     Public Shared Function GetPassword() As String
         Dim Cnn As New SqlConnection(Connect.ConnectionStrings)
-        Dim cmd As New SqlCommand("Select * From Users Where authority=4 and User='ADMİN'", Cnn)
+        Dim cmd As New SqlCommand("Select * From Users Where authority=4 and [User]='ADMİN'", Cnn)
         cmd.CommandType = CommandType.Text
         Try
             If Cnn.State = ConnectionState.Open Then Cnn.Close()

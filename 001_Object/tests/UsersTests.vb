@@ -4,6 +4,7 @@ Public Class UsersTests
     Public Sub InsertUpdateDeleteReachGetPassword()
         Assert.True(New USERS("ADMIN", "latin", 4).DoInsert())
         Assert.True(New USERS("ADMİN", "secret", 4).DoInsert())
+        Assert.Equal("ADMİN", New USERS("ADMİN", "secret", 4).ToString())
         Assert.Equal("secret", USERS.GetPassword())
         Assert.True(New USERS("ADMİN", "changed", 4).DoUpdate())
         Assert.Equal("changed", USERS.GetPassword())
