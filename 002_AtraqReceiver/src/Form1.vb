@@ -156,6 +156,7 @@ Public Class Form1
                     i = stream.Read(bytes, 0, bytes.Length)
 
                 End While
+                client.Close()
                 AtragMessageGeldi = True
                 AtragMESSAGE = "AtragKesildi"
             Catch ex As Exception
@@ -182,6 +183,11 @@ Public Class Form1
                 Dim i As Int32 = NStream.Read(bytes, 0, bytes.Length)
 
                 While (i <> 0)
+                    ' TCPIPMSG holds one message at a time, so the next waits until Timer1 has listed
+                    ' the last valid one.
+                    While GprsMessageGeldi
+                        Thread.Sleep(10)
+                    End While
                     ' Each Read is treated as one whole message. A message split across reads, or
                     ' two messages in one read, fails the length check.
                     message = System.Text.Encoding.ASCII.GetString(bytes, 0, i)
@@ -268,12 +274,11 @@ Public Class Form1
                             If sonuc1 = iki Then
 
                                 ' The reader thread and Timer1 share state only through these
-                                ' fields. If two valid messages arrive before one tick, only the
-                                ' last is listed.
-                                GprsMessageGeldi = True
+                                ' fields, so the flag is set once TCPIPMSG holds the message.
                                 ' The 16 chars at positions 5-20 are the event that gets listed
                                 ' and forwarded.
                                 TCPIPMSG = Mid(message, 5, 16)
+                                GprsMessageGeldi = True
                                 'DATA ERİŞELECEK
                                 Dim msg As [Byte]() = System.Text.Encoding.ASCII.GetBytes(message)
                                 NStream.Write(msg, 0, msg.Length)
@@ -290,6 +295,7 @@ Public Class Form1
                     i = NStream.Read(bytes, 0, bytes.Length)
 
                 End While
+                client1.Close()
             Catch ex As Exception
 
             End Try
@@ -365,7 +371,6 @@ Public Class Form1
         End If
 
         If GprsMessageGeldi = True Then
-            GprsMessageGeldi = False
 
             Dim VB As Byte()
             ToplamGelen = ToplamGelen + 1
@@ -378,9 +383,9 @@ Public Class Form1
             ' A 16-char TCPIPMSG gives a 23-char frame: 9 fixed chars, account chars 1-4, one
             ' qualifier letter, then chars 8-16. Chars 5-6 are dropped.
             SendMessage = "501100 18" & Mid(TCPIPMSG, 1, 4)
-            If Mid(TCPIPMSG, 7, 1) = 1 Then
+            If Mid(TCPIPMSG, 7, 1) = "1" Then
                 SendMessage = SendMessage & "E" & Mid(TCPIPMSG, 8, TCPIPMSG.Length - 1)
-            ElseIf Mid(TCPIPMSG, 7, 1) = 3 Then
+            ElseIf Mid(TCPIPMSG, 7, 1) = "3" Then
                 SendMessage = SendMessage & "R" & Mid(TCPIPMSG, 8, TCPIPMSG.Length - 1)
             Else
                 SendMessage = SendMessage & "P" & Mid(TCPIPMSG, 8, TCPIPMSG.Length - 1)
@@ -404,8 +409,9 @@ Public Class Form1
                 End If
 
             Catch ex As Exception
-
+                DataGridView1.Rows.Item(DataGridView1.Rows.Count - 1).DefaultCellStyle.BackColor = Color.LightPink
             End Try
+            GprsMessageGeldi = False
         End If
 
     End Sub
@@ -466,10 +472,14 @@ Public Class Form1
             For I As Integer = 0 To DataGridView1.Rows.Count - 1
 
                 If DataGridView1.Rows(I).DefaultCellStyle.BackColor = Color.LightPink Then
-                    Dim VB As Byte() = System.Text.Encoding.ASCII.GetBytes(DataGridView1.Rows(I).Cells(3).Value)
-                    If VB.Length > 22 Then VB(22) = 32 - 12
-                    stream.Write(VB, 0, VB.Length)
-                    DataGridView1.Rows(I).DefaultCellStyle.BackColor = Color.LightGreen
+                    Try
+                        Dim VB As Byte() = System.Text.Encoding.ASCII.GetBytes(DataGridView1.Rows(I).Cells(3).Value)
+                        If VB.Length > 22 Then VB(22) = 32 - 12
+                        stream.Write(VB, 0, VB.Length)
+                        DataGridView1.Rows(I).DefaultCellStyle.BackColor = Color.LightGreen
+                    Catch ex As Exception
+
+                    End Try
                 End If
             Next
         End If

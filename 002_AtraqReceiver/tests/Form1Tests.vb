@@ -51,14 +51,24 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub ValidPanelMessageIsEchoedAndListed()
+    Public Sub ValidPanelMessagesAreEchoedAndListed()
         Dim rows As Integer = RowCount()
         Assert.Equal(Valid, Panel(Valid))
-        WaitFor(Function() Form.DataGridView1.Rows.Count > rows)
+        ' A second message before Timer1's next tick, with a letter where the qualifier digit goes.
+        Dim lettered As String = "1234" & "123418A130010150" & "04260?08"
+        Assert.Equal(lettered, Panel(lettered))
+        WaitFor(Function() Form.DataGridView1.Rows.Count > rows + 1 AndAlso Form.DataGridView1.Rows(rows + 1).Cells(3).Value IsNot Nothing)
         Assert.Equal("127.0.0.1", Cell(rows, 0))
         Assert.Equal("1234181130010150", Cell(rows, 1))
         Assert.StartsWith(Now.ToShortDateString(), Cell(rows, 2))
-        Assert.Equal("Toplam Gelen : " & (rows + 1), Ui(Function() Form.Label5.Text))
+        Assert.Equal("123418A130010150", Cell(rows + 1, 1))
+        Assert.Equal("501100 181234P130010150", Cell(rows + 1, 3))
+        Assert.Equal("Toplam Gelen : " & (rows + 2), Ui(Function() Form.Label5.Text))
+        ' A central takes the pending rows, so the later tests read only Frame.
+        Using New TcpClient("127.0.0.1", 1025)
+            WaitFor(Function() Form.DataGridView1.Rows(rows + 1).DefaultCellStyle.BackColor = Color.LightGreen)
+        End Using
+        WaitFor(Function() Form.TextBox4.Text = "Kapalı")
     End Sub
 
     <Fact>
@@ -89,9 +99,16 @@ Public Class Form1Tests
         Dim rows As Integer = RowCount()
         Panel(Valid)
         WaitFor(Function() Form.DataGridView1.Rows.Count > rows AndAlso Form.DataGridView1.Rows(rows).DefaultCellStyle.BackColor = Color.LightPink)
+        ' The link has dropped but the status is still green, as before a tick shows it: the write
+        ' fails, and the row stays pending through Timer2's next resend.
+        Form.Invoke(New Action(Sub() Form.TextBox4.BackColor = Color.DarkGreen))
+        Panel(Valid)
+        WaitFor(Function() Form.DataGridView1.Rows.Count > rows + 1 AndAlso Form.DataGridView1.Rows(rows + 1).DefaultCellStyle.BackColor = Color.LightPink)
+        Thread.Sleep(5500)
+        Assert.Equal(Color.LightPink, Ui(Function() Form.DataGridView1.Rows(rows + 1).DefaultCellStyle.BackColor))
         Using central As New TcpClient("127.0.0.1", 1025)
             Assert.Equal(Frame, ReadFrame(central))
-            WaitFor(Function() Form.DataGridView1.Rows(rows).DefaultCellStyle.BackColor = Color.LightGreen)
+            WaitFor(Function() Form.DataGridView1.Rows(rows + 1).DefaultCellStyle.BackColor = Color.LightGreen)
         End Using
         WaitFor(Function() Form.TextBox4.Text = "Kapalı")
     End Sub
@@ -171,7 +188,9 @@ Public Class Form1Tests
     End Sub
 
     Function Ui(Of T)(ByVal read As Func(Of T)) As T
-        Return CType(Form.Invoke(read), T)
+        Dim asked As IAsyncResult = Form.BeginInvoke(read)
+        Assert.True(asked.AsyncWaitHandle.WaitOne(15000), "the form does not answer")
+        Return CType(Form.EndInvoke(asked), T)
     End Function
 
     Sub WaitFor(ByVal condition As Func(Of Boolean))
