@@ -87,8 +87,8 @@ Public Class Form1
             ' spl(2) is the GPRS port. A file with fewer than two lines throws here.
             Dim spl() As String = Veri.Split("*")
 
-            TextBox14.Text = spl(1).ToString
-            TextBox1.Text = spl(2).ToString
+            TextBox14.Text = spl(1)
+            TextBox1.Text = spl(2)
 
         End If
         AtragPort = TextBox14.Text
@@ -452,8 +452,8 @@ Public Class Form1
             rdrStream.Close()
             fsObj.Close()
             Dim spl() As String = Veri.Split("*")
-            TextBox14.Text = spl(1).ToString
-            TextBox1.Text = spl(2).ToString
+            TextBox14.Text = spl(1)
+            TextBox1.Text = spl(2)
             AtragPort = TextBox14.Text
             GprsPort = TextBox1.Text
         Catch ex As Exception
